@@ -6,12 +6,12 @@ Public Module mod_errores
 
     ''' <summary>
     ''' Appends one entry to Error.log and to a log named after NomMod, both in the folder that
-    ''' ArchivosErrolog resolves to.
+    ''' ArchivosErrolog names.
     ''' </summary>
     Public Sub SaveError(ByVal NomForm As String, ByVal NomMod As String, ByVal ErrorNum As Long, _
     ByVal ErrorDes As String, ByVal ErrorLinea As String)
 
-        Dim ruta As String = Environment.GetFolderPath(ArchivosErrolog)
+        Dim ruta As String = ArchivosErrolog
 
         Dim fiEntrada As System.IO.FileInfo
 
