@@ -79,10 +79,10 @@ Public Class SaveErrorTests
         SaveError("frmClientes", "modDatos", 5, "Acceso denegado", "120")
         SaveError("Ventas", "clsFactura", "Guardar", "Error", "False", "33", Nothing)
 
-        Assert.StartsWith("Fecha:", Leer("modDatos.log"))
-        Assert.Equal(1, Entradas(Leer("modDatos.log")))
-        Assert.StartsWith("Fecha:", Leer("Ventas_clsFactura.log"))
-        Assert.Equal(1, Entradas(Leer("Ventas_clsFactura.log")))
+        For Each log As String In {Leer("modDatos.log"), Leer("Ventas_clsFactura.log")}
+            Assert.StartsWith("Fecha:", log)
+            Assert.Equal(1, Entradas(log))
+        Next
         Dim errores As String = Leer("Error.log")
         Assert.StartsWith("Fecha:", errores)
         Assert.Contains("Forma:frmClientes", errores)
