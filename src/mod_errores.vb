@@ -33,24 +33,24 @@ Public Module mod_errores
 
 
         ' The entry is built once and written unchanged to both logs.
-        Dim json As New System.Text.StringBuilder
+        Dim registro As New System.Text.StringBuilder
 
-        json.AppendLine("Fecha:" & Now)
-        json.AppendLine("Forma:" & NomForm)
-        json.AppendLine("Modulo:" & NomMod)
-        json.AppendLine("Num:" & ErrorNum)
-        json.AppendLine("Line:" & ErrorLinea)
-        json.AppendLine("Detalle:" & ErrorDes)
-        json.AppendLine("------------------------------------")
-        json.AppendLine()
+        registro.AppendLine("Fecha:" & Now)
+        registro.AppendLine("Forma:" & NomForm)
+        registro.AppendLine("Modulo:" & NomMod)
+        registro.AppendLine("Num:" & ErrorNum)
+        registro.AppendLine("Line:" & ErrorLinea)
+        registro.AppendLine("Detalle:" & ErrorDes)
+        registro.AppendLine("------------------------------------")
+        registro.AppendLine()
         ' Append mode creates the file when it is missing, including right after the deletion
         ' above.
         Using escribir As New StreamWriter(ruta & "\Error.log", True)
-            escribir.Write(json.ToString)
+            escribir.Write(registro.ToString)
         End Using
 
         Using escribir As New StreamWriter(ruta & "\" & NomMod & ".log", True)
-            escribir.Write(json.ToString)
+            escribir.Write(registro.ToString)
         End Using
     End Sub
 
@@ -83,34 +83,34 @@ Public Module mod_errores
             End If
         End If
 
-        Dim json As New System.Text.StringBuilder
+        Dim registro As New System.Text.StringBuilder
 
-        json.AppendLine("Fecha:" & Now)
-        json.AppendLine("Proyecto:" & Proyecto)
-        json.AppendLine("Clase:" & Clase)
-        json.AppendLine("Sub:" & SubOFuncion)
-        json.AppendLine("Tipo:" & Tipo)
-        json.AppendLine("Retorno:" & Retorno)
-        json.AppendLine("Linea:" & Linea)
+        registro.AppendLine("Fecha:" & Now)
+        registro.AppendLine("Proyecto:" & Proyecto)
+        registro.AppendLine("Clase:" & Clase)
+        registro.AppendLine("Sub:" & SubOFuncion)
+        registro.AppendLine("Tipo:" & Tipo)
+        registro.AppendLine("Retorno:" & Retorno)
+        registro.AppendLine("Linea:" & Linea)
         ' With no exception, the Detalle line is left out instead of failing on Nothing.
         If Ex IsNot Nothing Then
-            json.AppendLine("Detalle:" & Ex.Message)
+            registro.AppendLine("Detalle:" & Ex.Message)
         End If
         ' Known passwords become *** before the SQL reaches the log. An empty SQL adds no line.
         If SQL <> "" Then
             SQL = SQL.Replace("<DB_PASSWORD_1>", "***")
             SQL = SQL.Replace("<DB_PASSWORD_2>", "***")
-            json.AppendLine("SQL:" & SQL)
+            registro.AppendLine("SQL:" & SQL)
         End If
 
-        json.AppendLine("------------------------------------")
-        json.AppendLine()
+        registro.AppendLine("------------------------------------")
+        registro.AppendLine()
         Using escribir As New StreamWriter(ruta & "Error.log", True)
-            escribir.Write(json.ToString)
+            escribir.Write(registro.ToString)
         End Using
 
         Using escribir As New StreamWriter(ruta & Proyecto & "_" & Clase & ".log", True)
-            escribir.Write(json.ToString)
+            escribir.Write(registro.ToString)
         End Using
     End Sub
 
